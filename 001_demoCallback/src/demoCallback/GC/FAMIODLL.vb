@@ -1,48 +1,4 @@
 Namespace demoCallback.GC
-''' <summary>
-''' Zero means success and every failure is negative, so callers can test the result against
-''' IOLBERR_SUCCESS or check for a value below zero.
-''' </summary>
-Public Enum IOLBERROR As Integer
-    IOLBERR_SUCCESS = 0
-    IOLBERR_ERROR = -1 ' general error
-
-    IOLBERR_PORTNO_INVALID = -2
-    IOLBERR_CHANNELNO_INVALID = -3
-    IOLBERR_IOVALUE_INVALID = -4
-    IOLBERR_CYCLEVALUE_INVALID = -5
-    IOLBERR_EEPROMADDR_INVALID = -6
-    IOLBERR_EEPROMVALUE_INVALID = -7
-    IOLBERR_STATUSVALUE_INVALID = -8
-    IOLBERR_FRAMENO_INVALID = -9
-    IOLBERR_NOINITNET = -10
-    IOLBERR_NOINITPORT = -11
-    IOLBERR_COMMUNICATION_ERR = -12
-    IOLBERR_OTHER_ERR = -13
-    IOLBERR_OBJECT_INUSED = -14
-    IOLBERR_DEVICE_NOTCLOSED = -15
-    IOLBERR_TIMEOUT = -16
-    IOLBERR_PROPERTY_INVALID = -17
-
-    'fam-nport Ext-Error
-    IOLBERR_NPORT_ADDRESSTAKEN = -20
-    ''' <summary>
-    ''' The network-port codes start at -20, so they fall outside the -2 to -17 range given for
-    ''' iolb_board_getlasterror.
-    ''' </summary>
-    IOLBERR_NPORT_SENDPACKETFAIL = -21
-    IOLBERR_NPORT_RECEIVEPACKETFAIL = -22
-    IOLBERR_NPORT_INVALIDANSWER = -23
-    IOLBERR_NPORT_DEVICENOTFOUND = -24
-End Enum
-
-
-''' <summary>
-''' Keep a reference to any delegate passed to iolb_board_setcallback for as long as the board may
-''' call it, or the garbage collector can collect it while native code still holds it.
-''' </summary>
-Public Delegate Sub FAM_IO_CALLBACK(ByVal comnot As UShort, ByVal statusstring As String, ByVal param As IntPtr)
-
 Public Module FAMIO
     'get iol board last error number(-2 ~ -17)
     Declare Function iolb_board_getlasterror Lib "FAMIO.dll" Alias "iolb_board_getlasterror" (ByVal comno As UShort) As IOLBERROR
