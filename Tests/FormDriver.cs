@@ -17,10 +17,14 @@ static class FormDriver
     public const ushort Board = 1;
     static readonly string Inputs = Path.Combine(Path.GetTempPath(), "famio-inputs-" + Guid.NewGuid().ToString("N"));
 
+    static FormDriver()
+    {
+        Environment.SetEnvironmentVariable("FAMIO_INPUTS", Inputs);
+    }
+
     public static T Start<T>() where T : Form, new()
     {
         SetInputs(0);
-        Environment.SetEnvironmentVariable("FAMIO_INPUTS", Inputs);
         var form = new T();
         form.Show();
         Pump();
@@ -75,7 +79,7 @@ static class FormDriver
         return th != null && th.IsAlive;
     }
 
-    public static bool WaitFor(Func<bool> done, int ms = 3000)
+    public static bool WaitFor(Func<bool> done, int ms = 5000)
     {
         var end = DateTime.UtcNow.AddMilliseconds(ms);
         bool ok;

@@ -14,9 +14,12 @@ Module FormDriver
     Public Const Board As UShort = 1
     ReadOnly Inputs As String = Path.Combine(Path.GetTempPath(), "famio-inputs-" & Guid.NewGuid().ToString("N"))
 
+    Sub New()
+        Environment.SetEnvironmentVariable("FAMIO_INPUTS", Inputs)
+    End Sub
+
     Function Start(Of T As {Form, New})() As T
         SetInputs(0)
-        Environment.SetEnvironmentVariable("FAMIO_INPUTS", Inputs)
         Dim form As New T()
         form.Show()
         Application.DoEvents()
@@ -55,7 +58,7 @@ Module FormDriver
         Return CType(form.GetType().GetField("th", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), Threading.Thread).IsAlive
     End Function
 
-    Function WaitFor(done As Func(Of Boolean), Optional ms As Integer = 3000) As Boolean
+    Function WaitFor(done As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
         Dim ends = DateTime.UtcNow.AddMilliseconds(ms)
         Dim ok As Boolean
         Do

@@ -50,9 +50,16 @@ struct board {
 static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;
 static struct board *boards[65536];
 
+static int tracing(void)
+{
+    static int on = -1;
+    if (on < 0) on = getenv("FAMIO_TRACE") != NULL;
+    return on;
+}
+
 #define RETURN(ret, fmt, ...) do { \
         long r_ = (ret); \
-        if (getenv("FAMIO_TRACE")) fprintf(stderr, "%s(" fmt ") = %ld\n", __func__, __VA_ARGS__, r_); \
+        if (tracing()) fprintf(stderr, "%s(" fmt ") = %ld\n", __func__, __VA_ARGS__, r_); \
         return r_; \
     } while (0)
 
