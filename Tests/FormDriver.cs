@@ -27,7 +27,7 @@ static class FormDriver
         SetInputs(0);
         var form = new T();
         form.Show();
-        Pump();
+        Application.DoEvents();
         return form;
     }
 
@@ -54,7 +54,7 @@ static class FormDriver
     public static void Click(Form form, string name)
     {
         ((Button)Find(form, name)).PerformClick();
-        Pump();
+        Application.DoEvents();
     }
 
     public static bool Green(Form form, string name)
@@ -85,7 +85,7 @@ static class FormDriver
         bool ok;
         while (!(ok = done()) && DateTime.UtcNow < end)
         {
-            Pump();
+            Application.DoEvents();
             Thread.Sleep(10);
         }
         return ok;
@@ -96,12 +96,7 @@ static class FormDriver
     {
         var boxes = Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name.Contains("MessageBox")).ToList();
         foreach (var box in boxes) box.BeginInvoke(new Action(box.Close));
-        Pump();
-        return boxes.Count;
-    }
-
-    static void Pump()
-    {
         Application.DoEvents();
+        return boxes.Count;
     }
 }
