@@ -117,7 +117,7 @@ public class JobTests : IDisposable
     {
         Click(form, "board_init");
         form.Close();
-        Assert.True(WaitFor(() => !BoardOpen()));
+        Assert.False(BoardOpen());
     }
 
     [Fact]

@@ -254,9 +254,9 @@ namespace demo
 
         private void board_init_Click(object sender, EventArgs e)
         {
-            // Byte.Parse throws for empty or non-numeric text and for values above 255, so board
-            // numbers are 0 to 255 before widening to UInt16.
-            UInt16 boardno = Byte.Parse(BoardNo.Text);
+            // Byte.TryParse turns down empty or non-numeric text and values above 255, and then
+            // nothing is opened, so board numbers are 0 to 255 before widening to UInt16.
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             GC.IOLBERROR iolbret = GC.IOLBERROR.FAMIO_ERROR_SUCCESS;
 
 
@@ -300,12 +300,12 @@ namespace demo
         }
 
         /// <summary>
-        /// Bit index 0 drives Output1. The colour set here is overwritten when the callback later
-        /// reports the output port change.
+        /// Bit index 0 drives Output1. The colour changes only when the write succeeds, and is
+        /// overwritten when the callback later reports the output port change.
         /// </summary>
         public void SetOutput1Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output1.BackColor;
             GC.IOLBERROR iolbret;
             // The toggle reads the button colour, not the port. It relies on UpdateUI_Output and
@@ -315,131 +315,131 @@ namespace demo
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 0, 0);
-                Output1.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output1.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 0, 1);
-                Output1.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output1.BackColor = System.Drawing.Color.Green;
             }
         }
 
         public void SetOutput2Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output2.BackColor;
             GC.IOLBERROR iolbret;
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 1, 0);
-                Output2.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output2.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 1, 1);
-                Output2.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output2.BackColor = System.Drawing.Color.Green;
             }
         }
 
         public void SetOutput3Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output3.BackColor;
             GC.IOLBERROR iolbret;
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 2, 0);
-                Output3.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output3.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 2, 1);
-                Output3.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output3.BackColor = System.Drawing.Color.Green;
             }
         }
 
         public void SetOutput4Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output4.BackColor;
             GC.IOLBERROR iolbret;
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 3, 0);
-                Output4.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output4.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 3, 1);
-                Output4.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output4.BackColor = System.Drawing.Color.Green;
             }
         }
 
         public void SetOutput5Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output5.BackColor;
             GC.IOLBERROR iolbret;
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 4, 0);
-                Output5.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output5.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 4, 1);
-                Output5.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output5.BackColor = System.Drawing.Color.Green;
             }
         }
 
         public void SetOutput6Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output6.BackColor;
             GC.IOLBERROR iolbret;
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 5, 0);
-                Output6.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output6.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 5, 1);
-                Output6.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output6.BackColor = System.Drawing.Color.Green;
             }
         }
 
         public void SetOutput7Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output7.BackColor;
             GC.IOLBERROR iolbret;
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 6, 0);
-                Output7.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output7.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 6, 1);
-                Output7.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output7.BackColor = System.Drawing.Color.Green;
             }
         }
 
         public void SetOutput8Status(UInt32 val)
         {
-            ushort boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             System.Drawing.Color col = Output8.BackColor;
             GC.IOLBERROR iolbret;
             if (col == System.Drawing.Color.Green)
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 7, 0);
-                Output8.BackColor = System.Drawing.Color.Red;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output8.BackColor = System.Drawing.Color.Red;
             }
             else
             {
                 iolbret = GC.FAMIO.iolb_write_outbit(boardno, 7, 1);
-                Output8.BackColor = System.Drawing.Color.Green;
+                if (GC.IOLBERROR.FAMIO_ERROR_SUCCESS == iolbret) Output8.BackColor = System.Drawing.Color.Green;
             }
         }
 
@@ -517,8 +517,8 @@ namespace demo
 
         public void FormClose(UInt32 val)
         {
-            uint boardno = Byte.Parse(BoardNo.Text);
-            // The cast cannot truncate because Byte.Parse has already capped the value at 255.
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
+            // The cast cannot truncate because Byte.TryParse has already capped the value at 255.
             GC.FAMIO.iolb_board_close((UInt16)boardno);
         }
 
@@ -526,15 +526,14 @@ namespace demo
         {
             VoidDelegate vdRSP = FormClose;
             UInt32 param = UInt32.Parse("0");
-            // Queued with BeginInvoke, so FormClose runs later from the message queue rather than
-            // inside this handler.
-            this.BeginInvoke(vdRSP, new Object[] { param });
+            // Called here, not queued, so the board is closed before the window is gone.
+            vdRSP(param);
         }
 
         private void button_Terminate_Click(object sender, EventArgs e)
         {
 
-            byte boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             // The bit number is parsed as a byte, so values 0 to 255 are accepted here without
             // further range checks.
             byte bitno = Byte.Parse(textBoxbitno.Text);
@@ -544,7 +543,7 @@ namespace demo
         private void button_Pulse_Click(object sender, EventArgs e)
         {
 
-            byte boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             byte bitno = Byte.Parse(textBoxbitno.Text);
 
             GC.FAMIO.iolb_board_pulser_pulse((UInt16)boardno, (UInt16)bitno, false, 10, 1000, 1000, 200);
@@ -553,7 +552,7 @@ namespace demo
 
         private void delayoff_Click(object sender, EventArgs e)
         {
-            byte boardno = Byte.Parse(BoardNo.Text);
+            if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             
 
             GC.FAMIO.iolb_write_delayOff((UInt16)boardno, GC.SECONDEEVERY.FAMIO_DELAYOFF_1_0, 1);

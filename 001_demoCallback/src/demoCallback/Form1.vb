@@ -17,7 +17,7 @@ Public Class Form1
         Dim outport_last As UInt32
         Dim inport As UInt32
         Dim inport_last As UInt32
-        nComNo = CType(TextBoxBoardNo.Text, Integer)
+        Me.Invoke(New MethodInvoker(Sub() nComNo = CType(TextBoxBoardNo.Text, Integer)))
         Dim rc As IOLBERROR = IOLBERROR.FAMIO_ERROR_SUCCESS
         While (True)
             rc = FAMIO.iolb_board_waitportevent(nComNo, 5000)
@@ -33,7 +33,7 @@ Public Class Form1
                 outport_last = FAMIO.iolb_read_outport_last(nComNo, 0)
                 '读卡输入口0
                 If (FAMIO.ISIOPORTCHG(inport, inport_last)) Then
-                    UpdateUI_Input(inport)
+                    Me.Invoke(New Action(Of UInt32)(AddressOf UpdateUI_Input), inport)
                     ' Edge checks look only at bit 0, which the message titles call port 1. Each
                     ' MessageBox blocks this loop until it is dismissed, so no further port events
                     ' are read meanwhile.
@@ -44,7 +44,7 @@ Public Class Form1
                     End If
                 End If
                 If (FAMIO.ISIOPORTCHG(outport, outport_last)) Then
-                    UpdateUI_Output(outport)
+                    Me.Invoke(New Action(Of UInt32)(AddressOf UpdateUI_Output), outport)
                     If (FAMIO.ISIOBITCHG_120(outport, outport_last, 0)) Then
                         System.Windows.Forms.MessageBox.Show("上升沿", "低电平触发卡输出端口1", System.Windows.Forms.MessageBoxButtons.OK)
                     ElseIf (FAMIO.ISIOBITCHG_021(outport, outport_last, 0)) Then
@@ -169,8 +169,8 @@ Public Class Form1
         Dim inputfilter As UInt16
         Dim type As Byte
         Dim FWver As Byte
-        ' Text that is not a number, or lies outside the UShort range, throws here.
-        nComNo = CType(TextBoxBoardNo.Text, Integer)
+        ' Text that is not a number, or lies outside the UShort range, opens nothing.
+        If Not UShort.TryParse(TextBoxBoardNo.Text, nComNo) Then Exit Sub
         Dim rc As IOLBERROR = IOLBERROR.FAMIO_ERROR_SUCCESS
         If (RadioButtonCOM.Checked = True) Then
             Dim desc As String = ""
@@ -188,6 +188,7 @@ Public Class Form1
             ' open board.
             th.Abort()
             th = New Thread(AddressOf PortListenThread)
+            th.IsBackground = True
             th.Start()
             inport = FAMIO.iolb_read_inport(nComNo, 0)
             outport = FAMIO.iolb_read_outport(nComNo, 0)
@@ -220,81 +221,65 @@ Public Class Form1
     ''' </summary>
     Private Sub Output1_Click(sender As Object, e As EventArgs) Handles Output1.Click
         If (Me.Output1.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 0, &H1)
-            Me.Output1.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 0, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output1.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 0, &H0)
-            Me.Output1.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 0, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output1.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
     Private Sub Output2_Click(sender As Object, e As EventArgs) Handles Output2.Click
         If (Me.Output2.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 1, &H1)
-            Me.Output2.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 1, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output2.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 1, &H0)
-            Me.Output2.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 1, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output2.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
     Private Sub Output3_Click(sender As Object, e As EventArgs) Handles Output3.Click
         If (Me.Output3.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 2, &H1)
-            Me.Output3.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 2, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output3.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 2, &H0)
-            Me.Output3.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 2, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output3.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
     Private Sub Output4_Click(sender As Object, e As EventArgs) Handles Output4.Click
         If (Me.Output4.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 3, &H1)
-            Me.Output4.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 3, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output4.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 3, &H0)
-            Me.Output4.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 3, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output4.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
     Private Sub Output5_Click(sender As Object, e As EventArgs) Handles Output5.Click
         If (Me.Output5.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 4, &H1)
-            Me.Output5.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 4, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output5.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 4, &H0)
-            Me.Output5.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 4, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output5.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
     Private Sub Output6_Click(sender As Object, e As EventArgs) Handles Output6.Click
         If (Me.Output6.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 5, &H1)
-            Me.Output6.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 5, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output6.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 5, &H0)
-            Me.Output6.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 5, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output6.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
     Private Sub Output7_Click(sender As Object, e As EventArgs) Handles Output7.Click
         If (Me.Output7.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 6, &H1)
-            Me.Output7.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 6, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output7.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 6, &H0)
-            Me.Output7.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 6, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output7.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
     Private Sub Output8_Click(sender As Object, e As EventArgs) Handles Output8.Click
         If (Me.Output8.BackColor = System.Drawing.Color.Red) Then
-            FAMIO.iolb_write_outbit(nComNo, 7, &H1)
-            Me.Output8.BackColor = System.Drawing.Color.Green
+            If (FAMIO.iolb_write_outbit(nComNo, 7, &H1) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output8.BackColor = System.Drawing.Color.Green
         Else
-            FAMIO.iolb_write_outbit(nComNo, 7, &H0)
-            Me.Output8.BackColor = System.Drawing.Color.Red
+            If (FAMIO.iolb_write_outbit(nComNo, 7, &H0) = IOLBERROR.FAMIO_ERROR_SUCCESS) Then Me.Output8.BackColor = System.Drawing.Color.Red
         End If
     End Sub
 
