@@ -81,6 +81,9 @@ public class JobTests : IDisposable
     {
         SetInputs(0x04);
         Click(form, "board_init");
+        bool offTheFormsThread = false;
+        foreach (var name in new[] { "Input2", "Output4" })
+            Find(form, name).BackColorChanged += (s, e) => offTheFormsThread |= form.InvokeRequired;
         SetInputs(0x06);
         Assert.True(WaitFor(() => Colours(form, "Input") == "RGGRRRRR"));
         FAMIO.iolb_write_outbit(Board, 3, 1);
@@ -88,6 +91,7 @@ public class JobTests : IDisposable
         SetInputs(0x07);
         Assert.True(WaitFor(() => CloseMessageBoxes() > 0));
         Assert.True(Green(form, "Input1"));
+        Assert.False(offTheFormsThread);
     }
 
     [Fact]

@@ -72,6 +72,10 @@ Public Class JobTests
     Public Sub PortChangesRepaintTheButtonsAndAnEdgeOnBitZeroShowsAMessage()
         SetInputs(&H4)
         Click(form, "ButtonInit")
+        Dim offTheFormsThread As Boolean = False
+        For Each name In {"Input2", "Output4"}
+            AddHandler Find(form, name).BackColorChanged, Sub() offTheFormsThread = offTheFormsThread Or form.InvokeRequired
+        Next
         SetInputs(&H6)
         Assert.True(WaitFor(Function() Colours(form, "Input") = "RGGRRRRR"))
         FAMIO.iolb_write_outbit(Board, 3, True)
@@ -79,6 +83,7 @@ Public Class JobTests
         SetInputs(&H7)
         Assert.True(WaitFor(Function() CloseMessageBoxes() > 0))
         Assert.True(Green(form, "Input1"))
+        Assert.False(offTheFormsThread)
     End Sub
 
     <Fact>
@@ -109,7 +114,11 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub AFailedOpenOrCloseChangesNothing()
+    Public Sub ABoardNumberThatIsNoNumberOrAFailedOpenOrCloseChangesNothing()
+        Find(form, "TextBoxBoardNo").Text = "abc"
+        Click(form, "ButtonInit")
+        Assert.True(Find(form, "ButtonInit").Enabled)
+        Find(form, "TextBoxBoardNo").Text = "1"
         FAMIO.iolb_board_open("", Board)
         Click(form, "ButtonInit")
         Assert.False(Listening(form))

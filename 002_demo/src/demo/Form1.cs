@@ -194,7 +194,7 @@ namespace demo
         public void PortListenThread()
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            byte id = (byte)this.Invoke(new Func<byte>(() => byte.Parse(BoardNo.Text)));
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             // The loop has no exit of its own. It ends only when a wait reports the board is not
@@ -223,7 +223,7 @@ namespace demo
                     {
                         // The whole byte is redrawn, so all eight buttons resync even when only
                         // one bit moved.
-                        UpdateUI_Input(inport);
+                        this.Invoke(new Action<uint>(UpdateUI_Input), inport);
 
                         // Edges are reported for bit 0 only, and the else-if shows at most one
                         // message per port per event.
@@ -241,7 +241,7 @@ namespace demo
 
                     if (FAMIO.ISIOPORTCHG(outport, outport_last))
                     {
-                        UpdateUI_Output(outport);
+                        this.Invoke(new Action<uint>(UpdateUI_Output), outport);
 
                         if (FAMIO.ISIOBITCHG_021(outport, outport_last, 0))
                         {
@@ -264,7 +264,7 @@ namespace demo
         private void board_init_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             //打开板卡
@@ -282,6 +282,7 @@ namespace demo
 
                 //创建端口改变监听线程
                 th = new Thread(PortListenThread);
+                th.IsBackground = true;
                 // The listener is started only after a successful open, since a wait on a board
                 // that is not open would end it at once.
                 th.Start();
@@ -319,7 +320,7 @@ namespace demo
         private void board_close_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
 
             // If closing fails, the controls keep their open-state settings.
             IOLBERROR ret = FAMIO.iolb_board_close(id);
@@ -336,22 +337,22 @@ namespace demo
         private void Output1_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             // The button colour stands in for the output state: the toggle reads the colour, not
-            // the card. Output1 is bit 0, so OutputN writes bit N-1. The colour changes whatever
-            // ret holds.
+            // the card. Output1 is bit 0, so OutputN writes bit N-1. The colour changes only when
+            // ret reports success.
             Color curcolor = this.Output1.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 0, 0);
-                this.Output1.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output1.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 0, 1);
-                this.Output1.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output1.BackColor = Color.Green;
             }
         }
 
@@ -362,133 +363,133 @@ namespace demo
         private void Output2_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             Color curcolor = this.Output2.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 1, 0);
-                this.Output2.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output2.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 1, 1);
-                this.Output2.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output2.BackColor = Color.Green;
             }
         }
 
         private void Output3_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             Color curcolor = this.Output3.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 2, 0);
-                this.Output3.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output3.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 2, 1);
-                this.Output3.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output3.BackColor = Color.Green;
             }
         }
 
         private void Output4_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             Color curcolor = this.Output4.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 3, 0);
-                this.Output4.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output4.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 3, 1);
-                this.Output4.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output4.BackColor = Color.Green;
             }
         }
 
         private void Output5_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             Color curcolor = this.Output5.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 4, 0);
-                this.Output5.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output5.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 4, 1);
-                this.Output5.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output5.BackColor = Color.Green;
             }
         }
 
         private void Output6_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             Color curcolor = this.Output6.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 5, 0);
-                this.Output6.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output6.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 5, 1);
-                this.Output6.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output6.BackColor = Color.Green;
             }
         }
 
         private void Output7_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             Color curcolor = this.Output7.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 6, 0);
-                this.Output7.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output7.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 6, 1);
-                this.Output7.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output7.BackColor = Color.Green;
             }
         }
 
         private void Output8_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             Color curcolor = this.Output8.BackColor;
             IOLBERROR ret = IOLBERROR.FAMIO_ERROR_SUCCESS;
 
             if (curcolor == Color.Green)
             {
                 ret = FAMIO.iolb_write_outbit(id, 7, 0);
-                this.Output8.BackColor = Color.Red;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output8.BackColor = Color.Red;
             }
             else
             {
                 ret = FAMIO.iolb_write_outbit(id, 7, 1);
-                this.Output8.BackColor = Color.Green;
+                if (ret == IOLBERROR.FAMIO_ERROR_SUCCESS) this.Output8.BackColor = Color.Green;
             }
         }
 
@@ -503,7 +504,7 @@ namespace demo
         {
 
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             // byte.Parse throws on empty or non-numeric text and on values above 255, and the
             // exception leaves this handler.
             byte bitno = byte.Parse(textBoxbitno.Text);
@@ -515,7 +516,7 @@ namespace demo
         private void button_pulse_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             byte bitno = byte.Parse(textBoxbitno.Text);
 
             // Only the board and the bit come from the form; false, 100, 500, 500 and 200 are
@@ -526,7 +527,7 @@ namespace demo
         private void button_delayoff_Click(object sender, EventArgs e)
         {
             //获取id
-            byte id = byte.Parse(BoardNo.Text);
+            if (!byte.TryParse(BoardNo.Text, out byte id)) return;
             byte bitno = byte.Parse(textBoxbitno.Text);
 
             // Both calls use the same SECONDEEVERY value and a final argument of 1; the second

@@ -6,8 +6,8 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' Shared by the UI thread and the listener thread. CInt throws on non-numeric text, and values
-    ''' outside 0 to 65535 fail the conversion to UInt16.
+    ''' Shared by the UI thread and the listener thread. Init opens nothing for text that is not a
+    ''' number from 0 to 65535.
     ''' </summary>
     Private nComNo As UInt16
 
@@ -18,7 +18,7 @@ Public Class Form1
     Public Sub PortListenThread()
         ' The board number text box still holds the value ButtonInit parsed. It is disabled just
         ' after this thread starts.
-        nComNo = CInt(TextBoxBoardNo.Text)
+        Me.Invoke(New MethodInvoker(Sub() nComNo = CInt(TextBoxBoardNo.Text)))
         Dim nRet As GC.IOLBERROR = GC.IOLBERROR.FAMIO_ERROR_SUCCESS
         While True
 
@@ -34,7 +34,7 @@ Public Class Form1
                 Dim nOutputPortStatus_Last As UInt32 = GC.FAMIO.iolb_read_outport_last(nComNo, 0) ' 读取前一次输出端口状态
 
                 If GC.FAMIO.ISIOPORTCHG(nInputPortStatus, nInputPortStatus_Last) Then   ' 输入端口状态发生改变处理代码
-                    UpdateUI_Input(nInputPortStatus)
+                    Me.Invoke(New Action(Of UInt32)(AddressOf UpdateUI_Input), nInputPortStatus)
                     ' Bit index 0 is input 1, the same bit as mask &H1. Because of ElseIf, at most
                     ' one box appears per port per event.
                     If GC.FAMIO.ISIOBITCHG_120(nInputPortStatus, nInputPortStatus_Last, 0) Then  ' 判断输入端口1上升沿，上升沿处理代码
@@ -47,7 +47,7 @@ Public Class Form1
                 End If
 
                 If GC.FAMIO.ISIOPORTCHG(nOutputPortStatus, nOutputPortStatus_Last) Then   ' 输出端口状态发生改变处理代码
-                    UpdateUI_Output(nOutputPortStatus)
+                    Me.Invoke(New Action(Of UInt32)(AddressOf UpdateUI_Output), nOutputPortStatus)
                     If GC.FAMIO.ISIOBITCHG_120(nOutputPortStatus, nOutputPortStatus_Last, 0) Then   ' 判断输出端口1上升沿，上升沿处理代码
                         MessageBox.Show("上升沿", "低电平触发卡输出端口1", MessageBoxButtons.OK)
                     ElseIf GC.FAMIO.ISIOBITCHG_021(nOutputPortStatus, nOutputPortStatus_Last, 0) Then
@@ -176,7 +176,7 @@ Public Class Form1
     End Sub
 
     Private Sub ButtonInit_Click(sender As System.Object, e As System.EventArgs) Handles ButtonInit.Click
-        nComNo = CInt(TextBoxBoardNo.Text)
+        If Not UInt16.TryParse(TextBoxBoardNo.Text, nComNo) Then Return
         Dim nRet As GC.IOLBERROR = GC.IOLBERROR.FAMIO_ERROR_SUCCESS
         ' 初始化板卡
 
@@ -202,6 +202,7 @@ Public Class Form1
             ' A started Thread cannot be started again, so each successful open creates a fresh
             ' listener.
             th = New Thread(AddressOf PortListenThread)
+            th.IsBackground = True
             th.Start()
             ' 初始化界面
             Dim inportstatus As UInt32 = GC.FAMIO.iolb_read_inport(nComNo, 0)
@@ -232,84 +233,68 @@ Public Class Form1
 
     Private Sub Output1_Click(sender As System.Object, e As System.EventArgs) Handles Output1.Click
         ' The button colour is the only record of the output state. A click writes the opposite
-        ' level and recolours the button without reading the port back. The bit index is the
-        ' button number minus one, so Output1 is bit 0.
+        ' level and, when the write succeeds, recolours the button without reading the port back.
+        ' The bit index is the button number minus one, so Output1 is bit 0.
         If Output1.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 0, True)
-            Output1.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 0, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output1.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 0, False)
-            Output1.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 0, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output1.BackColor = Color.Red
         End If
     End Sub
 
     Private Sub Output2_Click(sender As System.Object, e As System.EventArgs) Handles Output2.Click
         If Output2.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 1, True)
-            Output2.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 1, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output2.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 1, False)
-            Output2.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 1, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output2.BackColor = Color.Red
         End If
     End Sub
 
     Private Sub Output3_Click(sender As System.Object, e As System.EventArgs) Handles Output3.Click
         If Output3.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 2, True)
-            Output3.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 2, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output3.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 2, False)
-            Output3.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 2, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output3.BackColor = Color.Red
         End If
     End Sub
 
     Private Sub Output4_Click(sender As System.Object, e As System.EventArgs) Handles Output4.Click
         If Output4.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 3, True)
-            Output4.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 3, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output4.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 3, False)
-            Output4.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 3, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output4.BackColor = Color.Red
         End If
     End Sub
 
     Private Sub Output5_Click(sender As System.Object, e As System.EventArgs) Handles Output5.Click
         If Output5.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 4, True)
-            Output5.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 4, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output5.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 4, False)
-            Output5.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 4, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output5.BackColor = Color.Red
         End If
     End Sub
 
     Private Sub Output6_Click(sender As System.Object, e As System.EventArgs) Handles Output6.Click
         If Output6.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 5, True)
-            Output6.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 5, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output6.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 5, False)
-            Output6.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 5, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output6.BackColor = Color.Red
         End If
     End Sub
 
     Private Sub Output7_Click(sender As System.Object, e As System.EventArgs) Handles Output7.Click
         If Output7.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 6, True)
-            Output7.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 6, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output7.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 6, False)
-            Output7.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 6, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output7.BackColor = Color.Red
         End If
     End Sub
 
     Private Sub Output8_Click(sender As System.Object, e As System.EventArgs) Handles Output8.Click
         If Output8.BackColor = Color.Red Then
-            GC.FAMIO.iolb_write_outbit(nComNo, 7, True)
-            Output8.BackColor = Color.Green
+            If GC.FAMIO.iolb_write_outbit(nComNo, 7, True) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output8.BackColor = Color.Green
         Else
-            GC.FAMIO.iolb_write_outbit(nComNo, 7, False)
-            Output8.BackColor = Color.Red
+            If GC.FAMIO.iolb_write_outbit(nComNo, 7, False) = GC.IOLBERROR.FAMIO_ERROR_SUCCESS Then Output8.BackColor = Color.Red
         End If
     End Sub
 
@@ -321,8 +306,7 @@ Public Class Form1
 
 
     Private Sub Button_Termintate_Click(sender As System.Object, e As System.EventArgs) Handles Button_Termintate.Click
-        ' Same conversion rules as the board number: non-numeric text throws, and values outside
-        ' the UInt16 range fail.
+        ' Non-numeric text throws, and values outside the UInt16 range fail.
         Dim bitno As UInt16 = CInt(TextBoxBitNo.Text)
 
         GC.FAMIO.iolb_board_pulser_terminate(nComNo, bitno)
