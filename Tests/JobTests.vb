@@ -61,10 +61,10 @@ Public Class JobTests
     Public Sub AnOutputButtonTogglesItsOwnBit()
         Click(form, "ButtonInit")
         Click(form, "Output3")
-        Assert.True(Green(form, "Output3"))
+        Assert.True(WaitFor(Function() Green(form, "Output3")))
         Assert.Equal(4UI, FAMIO.iolb_read_outport(Board, 0))
         Click(form, "Output3")
-        Assert.False(Green(form, "Output3"))
+        Assert.True(WaitFor(Function() Not Green(form, "Output3")))
         Assert.Equal(0UI, FAMIO.iolb_read_outport(Board, 0))
     End Sub
 
