@@ -278,8 +278,8 @@ namespace demo
                 fun = new GC.FAM_IO_CALLBACK(OnCALLBACK);
                 GC.FAMIO.iolb_board_setcallback(boardno, fun, this.Handle);
 
-                UInt16 preCnt;
-                GC.FAMIO.iolb_board_getinputfilter(boardno, 0, out preCnt);
+                UInt16 filterTime;
+                GC.FAMIO.iolb_board_getinputfilter(boardno, 0, out filterTime);
                 GC.FAMIO.iolb_board_setinputfilter(boardno, 0, 50);
 
                 // The callback only redraws when a port word changes, so without this first read
@@ -289,8 +289,8 @@ namespace demo
                 UpdateUI_Input(UInt32.Parse(inputstatus.ToString()));
                 UpdateUI_Output(UInt32.Parse(outputstatus.ToString()));
 
-                byte networkID, stationID;
-                GC.FAMIO.iolb_board_getboardinfo(boardno, out networkID, out stationID);
+                byte version, cardtype;
+                GC.FAMIO.iolb_board_getboardinfo(boardno, out version, out cardtype);
                 // The board number is locked while the board is open because every later handler
                 // re-parses BoardNo.Text and must address the same board.
                 BoardNo.Enabled = false;

@@ -306,7 +306,7 @@ namespace demo
 
                 byte boardtype;
                 byte bSoftwareVersion;
-                FAMIO.iolb_board_getboardinfo(id, out boardtype, out bSoftwareVersion);
+                FAMIO.iolb_board_getboardinfo(id, out bSoftwareVersion, out boardtype);
 
                 //禁用有关控件
                 BoardNo.Enabled = false;

@@ -182,7 +182,7 @@ Public Class Form1
 
         Dim revision As Byte
         Dim objname As String
-        Dim codeCharactor As Byte
+        Dim cardtype As Byte
         ' COM and PCIe differ only in the object name passed to open. Both use the board number
         ' from the text box.
         If RadioButtonCOM.Checked Then
@@ -196,7 +196,7 @@ Public Class Form1
         ' On a failed open nothing changes: no listener starts and the buttons keep their state.
         If GC.IOLBERROR.FAMIO_ERROR_SUCCESS = nRet Then
             ' 获取板卡版本信息
-            GC.FAMIO.iolb_board_getboardinfo(nComNo, revision, codeCharactor)
+            GC.FAMIO.iolb_board_getboardinfo(nComNo, revision, cardtype)
             ' 开启一个侦听端口事件线程
             th.Abort()
             ' A started Thread cannot be started again, so each successful open creates a fresh
@@ -207,8 +207,8 @@ Public Class Form1
             ' 初始化界面
             Dim inportstatus As UInt32 = GC.FAMIO.iolb_read_inport(nComNo, 0)
             Dim outportstatus As UInt32 = GC.FAMIO.iolb_read_outport(nComNo, 0)
-            Dim boardidx As UInt16 = 0
-            GC.FAMIO.iolb_board_getinputfilter(nComNo, 0, boardidx)
+            Dim filtertime As UInt16 = 0
+            GC.FAMIO.iolb_board_getinputfilter(nComNo, 0, filtertime)
             ' Sets the input filter of port 0 to 50 on every successful open.
             GC.FAMIO.iolb_board_setinputfilter(nComNo, 0, 50)
             UpdateUI_Input(inportstatus)
