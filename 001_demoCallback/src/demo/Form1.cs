@@ -286,8 +286,8 @@ namespace demo
                 // the buttons would keep their default look until the first edge.
                 UInt32 inputstatus = GC.FAMIO.iolb_read_inport(boardno, 0);
                 UInt32 outputstatus = GC.FAMIO.iolb_read_outport(boardno, 0);
-                UpdateUI_Input(UInt32.Parse(inputstatus.ToString()));
-                UpdateUI_Output(UInt32.Parse(outputstatus.ToString()));
+                UpdateUI_Input(inputstatus);
+                UpdateUI_Output(outputstatus);
 
                 byte version, cardtype;
                 GC.FAMIO.iolb_board_getboardinfo(boardno, out version, out cardtype);
@@ -446,7 +446,7 @@ namespace demo
         private void Output1_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput1Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             // BeginInvoke queues the toggle to run after this click handler returns, instead of
             // running it inline.
             this.BeginInvoke(vdRSP, new Object[] { param });
@@ -455,49 +455,49 @@ namespace demo
         private void Output2_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput2Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             this.BeginInvoke(vdRSP, new Object[] { param });
         }
 
         private void Output3_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput3Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             this.BeginInvoke(vdRSP, new Object[] { param });
         }
 
         private void Output4_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput4Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             this.BeginInvoke(vdRSP, new Object[] { param });
         }
 
         private void Output5_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput5Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             this.BeginInvoke(vdRSP, new Object[] { param });
         }
 
         private void Output6_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput6Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             this.BeginInvoke(vdRSP, new Object[] { param });
         }
 
         private void Output7_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput7Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             this.BeginInvoke(vdRSP, new Object[] { param });
         }
 
         private void Output8_Click(object sender, EventArgs e)
         {
             VoidDelegate vdRSP = SetOutput8Status;
-            UInt32 param = UInt32.Parse("0");
+            UInt32 param = 0;
             this.BeginInvoke(vdRSP, new Object[] { param });
         }
 
@@ -518,16 +518,13 @@ namespace demo
         public void FormClose(UInt32 val)
         {
             if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
-            // The cast cannot truncate because Byte.TryParse has already capped the value at 255.
-            GC.FAMIO.iolb_board_close((UInt16)boardno);
+            GC.FAMIO.iolb_board_close(boardno);
         }
 
         private void Form1_FormClosed(object sender, FormClosedEventArgs e)
         {
-            VoidDelegate vdRSP = FormClose;
-            UInt32 param = UInt32.Parse("0");
             // Called here, not queued, so the board is closed before the window is gone.
-            vdRSP(param);
+            FormClose(0);
         }
 
         private void button_Terminate_Click(object sender, EventArgs e)
@@ -537,7 +534,7 @@ namespace demo
             // The bit number is parsed as a byte, so values 0 to 255 are accepted here without
             // further range checks.
             byte bitno = Byte.Parse(textBoxbitno.Text);
-            GC.FAMIO.iolb_board_pulser_terminate((UInt16)boardno, (UInt16)bitno);
+            GC.FAMIO.iolb_board_pulser_terminate(boardno, bitno);
         }
 
         private void button_Pulse_Click(object sender, EventArgs e)
@@ -546,7 +543,7 @@ namespace demo
             if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             byte bitno = Byte.Parse(textBoxbitno.Text);
 
-            GC.FAMIO.iolb_board_pulser_pulse((UInt16)boardno, (UInt16)bitno, false, 10, 1000, 1000, 200);
+            GC.FAMIO.iolb_board_pulser_pulse(boardno, bitno, false, 10, 1000, 1000, 200);
 
         }
 
@@ -555,8 +552,8 @@ namespace demo
             if (!Byte.TryParse(BoardNo.Text, out byte boardno)) return;
             
 
-            GC.FAMIO.iolb_write_delayOff((UInt16)boardno, GC.SECONDEEVERY.FAMIO_DELAYOFF_1_0, 1);
-            GC.FAMIO.iolb_write_delayOff2((UInt16)boardno, 0, GC.SECONDEEVERY.FAMIO_DELAYOFF_1_0, 1);
+            GC.FAMIO.iolb_write_delayOff(boardno, GC.SECONDEEVERY.FAMIO_DELAYOFF_1_0, 1);
+            GC.FAMIO.iolb_write_delayOff2(boardno, 0, GC.SECONDEEVERY.FAMIO_DELAYOFF_1_0, 1);
         }
 
 

@@ -33,7 +33,7 @@ namespace demo
         /// </summary>
         public void UpdateUI_Input(uint inportstatus)
         {
-            if ((uint)(1) == (inportstatus & (uint)(1)))
+            if (1 == (inportstatus & 1))
             {
                 Input1.BackColor = Color.Green;
             }
@@ -42,7 +42,7 @@ namespace demo
                 Input1.BackColor = Color.Red;
             }
 
-            if ((uint)(2) == (inportstatus & (uint)(2)))
+            if (2 == (inportstatus & 2))
             {
                 Input2.BackColor = Color.Green;
             }
@@ -51,7 +51,7 @@ namespace demo
                 Input2.BackColor = Color.Red;
             }
 
-            if ((uint)(4) == (inportstatus & (uint)(4)))
+            if (4 == (inportstatus & 4))
             {
                 Input3.BackColor = Color.Green;
             }
@@ -60,7 +60,7 @@ namespace demo
                 Input3.BackColor = Color.Red;
             }
 
-            if ((uint)(8) == (inportstatus & (uint)(8)))
+            if (8 == (inportstatus & 8))
             {
                 Input4.BackColor = Color.Green;
             }
@@ -69,7 +69,7 @@ namespace demo
                 Input4.BackColor = Color.Red;
             }
 
-            if ((uint)(0x10) == (inportstatus & (uint)(0x10)))
+            if (0x10 == (inportstatus & 0x10))
             {
                 Input5.BackColor = Color.Green;
             }
@@ -78,7 +78,7 @@ namespace demo
                 Input5.BackColor = Color.Red;
             }
 
-            if ((uint)(0x20) == (inportstatus & (uint)(0x20)))
+            if (0x20 == (inportstatus & 0x20))
             {
                 Input6.BackColor = Color.Green;
             }
@@ -88,7 +88,7 @@ namespace demo
             }
 
 
-            if ((uint)(0x40) == (inportstatus & (uint)(0x40)))
+            if (0x40 == (inportstatus & 0x40))
             {
                 Input7.BackColor = Color.Green;
             }
@@ -97,7 +97,7 @@ namespace demo
                 Input7.BackColor = Color.Red;
             }
 
-            if ((uint)(0x80) == (inportstatus & (uint)(0x80)))
+            if (0x80 == (inportstatus & 0x80))
             {
                 Input8.BackColor = Color.Green;
             }
@@ -115,7 +115,7 @@ namespace demo
         /// </summary>
         public void UpdateUI_Output(uint outportstatus)
         {
-            if ((uint)(1) == (outportstatus & (uint)(1)))
+            if (1 == (outportstatus & 1))
             {
                 Output1.BackColor = Color.Green;
             }
@@ -124,7 +124,7 @@ namespace demo
                 Output1.BackColor = Color.Red;
             }
 
-            if ((uint)(2) == (outportstatus & (uint)(2)))
+            if (2 == (outportstatus & 2))
             {
                 Output2.BackColor = Color.Green;
             }
@@ -133,7 +133,7 @@ namespace demo
                 Output2.BackColor = Color.Red;
             }
 
-            if ((uint)(4) == (outportstatus & (uint)(4)))
+            if (4 == (outportstatus & 4))
             {
                 Output3.BackColor = Color.Green;
             }
@@ -142,7 +142,7 @@ namespace demo
                 Output3.BackColor = Color.Red;
             }
 
-            if ((uint)(8) == (outportstatus & (uint)(8)))
+            if (8 == (outportstatus & 8))
             {
                 Output4.BackColor = Color.Green;
             }
@@ -151,7 +151,7 @@ namespace demo
                 Output4.BackColor = Color.Red;
             }
 
-            if ((uint)(0x10) == (outportstatus & (uint)(0x10)))
+            if (0x10 == (outportstatus & 0x10))
             {
                 Output5.BackColor = Color.Green;
             }
@@ -160,7 +160,7 @@ namespace demo
                 Output5.BackColor = Color.Red;
             }
 
-            if ((uint)(0x20) == (outportstatus & (uint)(0x20)))
+            if (0x20 == (outportstatus & 0x20))
             {
                 Output6.BackColor = Color.Green;
             }
@@ -170,7 +170,7 @@ namespace demo
             }
 
 
-            if ((uint)(0x40) == (outportstatus & (uint)(0x40)))
+            if (0x40 == (outportstatus & 0x40))
             {
                 Output7.BackColor = Color.Green;
             }
@@ -179,7 +179,7 @@ namespace demo
                 Output7.BackColor = Color.Red;
             }
 
-            if ((uint)(0x80) == (outportstatus & (uint)(0x80)))
+            if (0x80 == (outportstatus & 0x80))
             {
                 Output8.BackColor = Color.Green;
             }
@@ -301,8 +301,8 @@ namespace demo
                 FAMIO.iolb_board_setinputfilter(id, 0, 50);
                
                 //UI反映
-                UpdateUI_Input(UInt32.Parse(inport.ToString()));
-                UpdateUI_Output(UInt32.Parse(outport.ToString()));
+                UpdateUI_Input(inport);
+                UpdateUI_Output(outport);
 
                 byte boardtype;
                 byte bSoftwareVersion;
