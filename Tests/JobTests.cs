@@ -1,4 +1,4 @@
-// Jobs 1 to 8 of a C# demo through its own Form1 on the board stand-in, compiled into the tests of P1,
+// The jobs of a C# demo through its own Form1 on the board stand-in, compiled into the tests of P1,
 // whose callback brings it the port changes, and of P3 (P3 defined), whose listener thread does.
 using System;
 using System.Windows.Forms;

@@ -1,4 +1,4 @@
-' Jobs 1 to 8 of a VB demo through its own Form1 on the board stand-in, compiled into the tests of P2 and
+' The jobs of a VB demo through its own Form1 on the board stand-in, compiled into the tests of P2 and
 ' of P4 (P4 defined); in both a listener thread brings the form the port changes. Each test project
 ' imports the program's namespace and that of the FAMIO module it calls.
 Imports System.Windows.Forms

@@ -3,7 +3,7 @@ using GC;
 
 namespace P1Tests
 {
-    // Job 9: the bit helpers of GC.FAMIO that the forms judge port events with.
+    // The bit helpers of GC.FAMIO that the forms judge port events with.
     public class BitHelperTests
     {
         [Fact]

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports demoCallback.GC
 
-' Job 10: the bit helpers of the VB module demoCallback.GC.FAMIO that P2's listener judges port events with.
+' The bit helpers of the VB module demoCallback.GC.FAMIO that P2's listener judges port events with.
 Public Class BitHelperTests
 
     <Fact>
